@@ -1,0 +1,4 @@
+Partial Public Class Kaya
+    Inherits System.Windows.Forms.Form
+
+End Class
