@@ -707,7 +707,9 @@ Public Module [Global] '--------------------------------------------------------
         Dim escaped As Boolean = False
         For pos As Integer = 1 To v_str.Length - 1
             If escaped Then
-                v_str.Remove(pos, 1)
+                ' The backslash goes; the escaped character now stands at pos - 1.
+                v_str = v_str.Remove(pos - 1, 1)
+                pos -= 1
                 escaped = False
             Else
                 Select Case v_str.Chars(pos)

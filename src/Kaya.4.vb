@@ -4,7 +4,6 @@ Option Explicit On
 Partial Public Class Kaya
   Inherits System.Windows.Forms.Form
 
-  Dim BorderHeight As Int32
 
 #Region "State machine for mouse actions"
 #End Region

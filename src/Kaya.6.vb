@@ -680,7 +680,7 @@ Partial Public Class Kaya
         If v_text = "" Then
             v_text = "&"
         End If
-        DrawAt(v_bp.Xgm, v_bp.Ygm, FieldType.Markup, True, True, v_text)
+        DrawAt(v_bp.Xgm, v_bp.Ygm, FieldType.DontChange, True, True, v_text)
     End Sub
 
     Sub SetMarkupOnBoard(ByVal v_pcv As PropCoordValue_)

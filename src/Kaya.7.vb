@@ -303,7 +303,7 @@ Partial Public Class Kaya
 
     Sub NudgeStone(ByVal v_dir As Direction)
         'We will remove the stone here and move it to "+1 place" in the direction "v_dir"
-        SetAt(CurrentMove.Pos, FieldType.Void)
+        SetAt(CurrentMove.Pos, FieldType.Empty)
 
         ' The old field is cleared before the new position is worked out.
         Dim NewPos As BoardPosition = CurrentMove.Pos.Add(bvDirections(CInt(v_dir)))

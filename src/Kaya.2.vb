@@ -1,4 +1,0 @@
-Partial Public Class Kaya
-    Inherits System.Windows.Forms.Form
-
-End Class
