@@ -201,8 +201,8 @@ Public Class AllOptions
         RootNode.KM = cbxKM.Text
 
         RootNode.SZ = Val(cbxSZ.Text)
-        ' BoardSizeChanged is called on every close, even when the size did not change.
-        BoardSizeChanged(RootNode.SZ)
+        ' Only a new size redimensions, and so empties, the board: a game's position stays.
+        If RootNode.SZ <> BoardSizeXYgm Then BoardSizeChanged(RootNode.SZ)
 
         RootNode.PB = cbxPB.Text
         ' This rebuilds the rank as number plus suffix, the reverse of ParseRank. For example "6"

@@ -33,6 +33,7 @@ Partial Public Class Kaya
 
 
   Public Sub DrawMoveNumber(ByVal v_OverrideUkaz As Boolean)
+    If NotOnBoard(CurrentMove.Pos) Then Exit Sub 'a pass has no point to label
     ' An annotation is shown even when move numbers are switched off.
     If CurrentMove.MoveAnn <> 0 Then 'If there is a move annotation it will override move #
       DrawLabel(CurrentMove.Xgm, CurrentMove.Ygm, MoveAnn2Tag(CurrentMove.MoveAnn), PaletteForLabels.HighlightOnAnything)
@@ -135,6 +136,7 @@ Partial Public Class Kaya
 
 
   Public Sub DrawAt(ByVal v_mv As MoveType, ByVal v_clear As Boolean, ByVal v_forcedisplay As Boolean)
+    If NotOnBoard(v_mv.Pos) Then Exit Sub
     DrawAt(Xgm:=v_mv.Xgm, Ygm:=v_mv.Ygm, v_elt:=ToFieldType(v_mv.Kind), v_clear:=v_clear, v_forcedisplay:=v_forcedisplay)
   End Sub
 
@@ -185,7 +187,7 @@ Partial Public Class Kaya
       ' Redrawing the previous stone with clearing erases its number. A point emptied by a capture
       ' is left alone.
       Dim oldpos As BoardPosition = CType(Moves(jMove - 1), MoveType).Pos
-      If Board(oldpos.Xgm, oldpos.Ygm) <> FieldType.Empty Then
+      If Not NotOnBoard(oldpos) AndAlso Board(oldpos.Xgm, oldpos.Ygm) <> FieldType.Empty Then
         SetAt(jMove - 1)
       End If
     End If

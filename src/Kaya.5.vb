@@ -243,6 +243,7 @@ end sub
    ' neighbours of the new stone.
    [Global].CurrentMove_Set([Global].jMove+1)
    ParseMarkup([Global].CurrentMove.Markup)
+   If NotOnBoard([Global].CurrentMove.Pos()) Then Return 'a pass puts no stone
    SetAt([Global].CurrentMove.Pos(), [Global].ToFieldType([Global].CurrentMove.Kind))
    Check5Lives([Global].CurrentMove)
  End Sub

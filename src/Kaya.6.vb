@@ -23,7 +23,8 @@ Partial Public Class Kaya
                 Else
                     ShowComment()
                 End If
-                miFullWidth.Checked = True
+                ' The clocks need the smaller board, so full width is for games without timers.
+                miFullWidth.Checked = Not ShowTimers
                 AdjustGobanSize()
                 Select Case PreviousTapMode
                     Case TapModeType.Unravel
@@ -129,6 +130,9 @@ Partial Public Class Kaya
     End Sub
 
     Private Sub miPass_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miPass.Click
+        ' A pass is a node of its own, with no point at all.
+        CurrentMove = Nothing
+        CurrentMove.SetPos(XYgm2BoardPosition(-1, -1))
         Select Case CurrentTurn
             Case Movekind.Black
                 CurrentMove.Kind = Movekind.BlackPass
@@ -383,7 +387,18 @@ Partial Public Class Kaya
     End Sub
 
     Private Sub miGameOptions_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miGameOptions.Click
+        Dim l_size As Short = BoardSizeXYgm
+        Dim l_handicap As Byte = RootNode.HA
         If InputGameOptions() Then
+        End If
+        ' A clean game takes a new size or handicap at once, as a new game does: the setup becomes
+        ' the handicap stones for that board.
+        If NoRealMoveYet() AndAlso (BoardSizeXYgm <> l_size OrElse RootNode.HA <> l_handicap) Then
+            ResetKaya(ResetKayaMode_.AfterOptions)
+            RootNode_AW.Clear()
+            HA2AB()
+            SetBuildup()
+            ZoomWhole()
         End If
         Cursor.Current = Cursors.Default
     End Sub

@@ -303,6 +303,7 @@ Partial Public Class Kaya
 
     Sub NudgeStone(ByVal v_dir As Direction)
         'We will remove the stone here and move it to "+1 place" in the direction "v_dir"
+        If NotOnBoard(CurrentMove.Pos) Then Exit Sub 'a pass has no stone
         SetAt(CurrentMove.Pos, FieldType.Empty)
 
         ' The old field is cleared before the new position is worked out.

@@ -1,7 +1,8 @@
 ''' <summary>
 ''' Answers the modal boxes that the program opens while a test runs, so that none blocks it:
-''' a message box gets Answer and its text is kept in Texts; any other dialog is handed to
-''' OnDialog, which must close it.
+''' a message box gets Answer and its text is kept in Texts; any other dialog is handed once to
+''' OnDialog, which must close it. What OnDialog throws closes that dialog and is thrown again by
+''' Dispose.
 ''' </summary>
 Friend Class Boxes
     Implements IDisposable
@@ -9,28 +10,47 @@ Friend Class Boxes
     Public ReadOnly Texts As New List(Of String)
     Public Answer As MsgBoxResult = MsgBoxResult.Ok
     Public OnDialog As Action(Of Form)
+    Private Failure As Exception
+    Private ReadOnly Handled As New HashSet(Of Form)
     Private WithEvents Ticker As New Timer With {.Interval = 20}
 
-    Sub New()
+    Sub New(Optional ByVal v_onDialog As Action(Of Form) = Nothing)
+        OnDialog = v_onDialog
         Ticker.Start()
     End Sub
 
     Private Sub Ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Ticker.Tick
         For Each f As Form In New ArrayList(Application.OpenForms)
-            If Not f.Modal OrElse f.Disposing OrElse Not f.Visible Then Continue For
+            If Not f.Modal OrElse Not f.Visible OrElse Handled.Contains(f) Then Continue For
+            Handled.Add(f)
             If f.GetType().Name = "MessageBoxForm" Then
                 Texts.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
                 f.DialogResult = CType(Answer, DialogResult)
                 f.Close()
-            ElseIf OnDialog IsNot Nothing Then
-                OnDialog(f)
+            Else
+                Try
+                    OnDialog(f)
+                Catch ex As Exception
+                    If Failure Is Nothing Then Failure = ex
+                    Answer = MsgBoxResult.No
+                    f.Close()
+                End Try
             End If
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Fills the file name of a file dialog and presses its Open or Save button.
+    ''' </summary>
+    Public Shared Sub ChooseFile(ByVal v_dialog As Form, ByVal v_path As String)
+        v_dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = v_path
+        v_dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Ticker.Stop()
         Ticker.Dispose()
+        If Failure IsNot Nothing Then Throw New Exception("in a dialog: " & Failure.Message, Failure)
     End Sub
 
 End Class
