@@ -20,23 +20,30 @@ Friend Class Boxes
     End Sub
 
     Private Sub Ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Ticker.Tick
-        For Each f As Form In New ArrayList(Application.OpenForms)
-            If Not f.Modal OrElse Not f.Visible OrElse Handled.Contains(f) Then Continue For
-            Handled.Add(f)
-            If f.GetType().Name = "MessageBoxForm" Then
-                Texts.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
-                f.DialogResult = CType(Answer, DialogResult)
+        ' Only the topmost dialog is answered: the ones below it wait for it.
+        Dim f As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal AndAlso x.Visible)
+        If f Is Nothing OrElse Handled.Contains(f) Then Return
+        Handled.Add(f)
+        If f.GetType().Name = "MessageBoxForm" Then
+            Texts.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+            f.DialogResult = CType(Answer, DialogResult)
+            f.Close()
+        Else
+            ' A timer does not tick again while its handler runs, so another one answers the
+            ' boxes that OnDialog opens.
+            Dim inner As New Timer With {.Interval = 20}
+            AddHandler inner.Tick, AddressOf Ticker_Tick
+            inner.Start()
+            Try
+                OnDialog(f)
+            Catch ex As Exception
+                If Failure Is Nothing Then Failure = ex
+                Answer = MsgBoxResult.No
                 f.Close()
-            Else
-                Try
-                    OnDialog(f)
-                Catch ex As Exception
-                    If Failure Is Nothing Then Failure = ex
-                    Answer = MsgBoxResult.No
-                    f.Close()
-                End Try
-            End If
-        Next
+            Finally
+                inner.Dispose()
+            End Try
+        End If
     End Sub
 
     ''' <summary>
