@@ -22,13 +22,12 @@ Friend Class Boxes
     Private Sub Ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Ticker.Tick
         ' Only the topmost dialog is answered: the ones below it wait for it.
         Dim f As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal AndAlso x.Visible)
-        If f Is Nothing OrElse Handled.Contains(f) Then Return
-        Handled.Add(f)
+        If f Is Nothing Then Return
         If f.GetType().Name = "MessageBoxForm" Then
-            Texts.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+            If Handled.Add(f) Then Texts.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
             f.DialogResult = CType(Answer, DialogResult)
             f.Close()
-        Else
+        ElseIf Handled.Add(f) Then
             ' A timer does not tick again while its handler runs, so another one answers the
             ' boxes that OnDialog opens.
             Dim inner As New Timer With {.Interval = 20}
