@@ -140,6 +140,7 @@ Partial Public Class Kaya
                 CurrentMove.Kind = Movekind.WhitePass
         End Select
         AddCurrentMove()
+        DeleteOldNumber()
     End Sub
 
     Private Sub miComment_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miComment.Click
@@ -550,13 +551,14 @@ Partial Public Class Kaya
             While True
                 l_x = l_tr.ReadLine
                 If l_x Is Nothing Then Exit While
-                ' Lines are joined with no separator, so line breaks in the file are dropped
-                ' before parsing.
-                l_total = l_total & l_x
+                ' Lines are joined with line breaks, so a comment keeps the lines it was saved with.
+                l_total = l_total & l_x & vbCrLf
             End While
             l_tr.Close()
             PresetRoot_for_Load()
             Parsing.ParseWholeText(l_total, Parsing.ParseMode_.InProperty, Nothing)
+            ' The file may name another size than the board laid out by ResetKaya.
+            ZoomWhole()
             l_total = Nothing
             DrawStone_Ukaz = True
             jMove = 0

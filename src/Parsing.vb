@@ -37,8 +37,7 @@ Public Module Parsing
     ''' <summary>
     ''' v_mode InProperty reads the text as SGF properties into the game record; the nodes go to
     ''' v_nodes, or to Moves when it is Nothing. Only the main line is read: the first ")" ends the
-    ''' first variation at every branch, so everything after it is skipped. Line breaks are already
-    ''' gone, because LoadFile joins the lines.
+    ''' first variation at every branch, so everything after it is skipped.
     ''' </summary>
     Public Sub ParseWholeText(ByVal v_text As String, ByVal v_mode As ParseMode_, ByVal v_nodes As ArrayList)
         Dim l_state As ParseState_ = ParseState_.ExpectingPropName
