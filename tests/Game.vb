@@ -45,6 +45,16 @@ Friend Module Game
         Return k
     End Function
 
+    ''' <summary>
+    ''' Answers the text dialog (TextInput1) with v_text and OK.
+    ''' </summary>
+    Public Function Typing(ByVal v_text As String) As Action(Of Form)
+        Return Sub(d)
+                   CType(d, TextInput1).tb1.Text = v_text
+                   CType(d, TextInput1).btnOK.PerformClick()
+               End Sub
+    End Function
+
     Public Sub Tap(ByVal k As Kaya, ByVal x As Short, ByVal y As Short)
         Drag(k, x, y, x, y)
     End Sub

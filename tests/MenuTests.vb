@@ -77,10 +77,7 @@ Public Class MenuTests
         k.miMarkTE.PerformClick()
         k.btnMarkBM.PerformClick()
         k.miMarkHO.PerformClick()
-        Using New Boxes(Sub(d)
-                            CType(d, TextInput1).tb1.Text = "sharp"
-                            CType(d, TextInput1).btnOK.PerformClick()
-                        End Sub)
+        Using New Boxes(Typing("sharp"))
             k.miComment.PerformClick()
         End Using
         Assert.Equal("sharp", k.tbComment.Text)

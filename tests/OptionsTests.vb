@@ -28,10 +28,7 @@ Public Class OptionsTests
         Try
             PresetRoot()
             Dim d As New AllOptions()
-            Using New Boxes(Sub(t)
-                                CType(t, TextInput1).tb1.Text = "7.5"
-                                CType(t, TextInput1).btnOK.PerformClick()
-                            End Sub)
+            Using New Boxes(Typing("7.5"))
                 d.cbxKM.SelectedItem = "<other>"
             End Using
             d.cbxPB.SelectedItem = "<owner>"

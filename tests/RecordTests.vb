@@ -59,10 +59,7 @@ Public Class RecordTests
         Dim k As Kaya = Shown(WelcomeChoice_.Record)
         RootNode.PB = "Ann"
         Play(k, "dd", "jd")
-        Using b As New Boxes(Sub(d)
-                                 CType(d, TextInput1).tb1.Text = "a]b:c"
-                                 CType(d, TextInput1).btnOK.PerformClick()
-                             End Sub)
+        Using b As New Boxes(Typing("a]b:c"))
             k.miComment.PerformClick()
             AlwaysAsk_Autosave = True
             NameIsDefault = True
