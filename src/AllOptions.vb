@@ -307,6 +307,7 @@ Public Class AllOptions
         cbxBR.DisplayMember = "BR"
         cbxWR.DisplayMember = "WR"
         cbxHA.DisplayMember = "HA"
+        cbxSZ.DisplayMember = "SZ"
         cbxKM.DisplayMember = "KM"
         cbxTM.DisplayMember = "TM"
         cbxOT.DisplayMember = "OT"

@@ -462,6 +462,7 @@ Public Module [Global] '--------------------------------------------------------
     ''' and the next search starts at position 4.
     ''' </summary>
     Public Function CommentEscape(ByVal raw As String) As String
+        raw = raw.Replace("\", "\\")
         Dim pos As Integer = InStr(raw, "]")
         While pos > 0
             raw = raw.Insert(pos - 1, "\")

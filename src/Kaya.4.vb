@@ -281,6 +281,7 @@ Partial Public Class Kaya
               Select Case v_ft
                 Case FieldType.Empty
                   BuildAt(v_bp, CurrentBuildKind)
+                  AlreadyTwice = False
                 Case FieldType.Black, FieldType.White
                   ' Repeated taps on one point cycle through the colours. For example, starting
                   ' with Black: the first tap places Black, the second places White, and the third

@@ -267,7 +267,7 @@ end sub
        ResetKaya(ResetKayaMode_.InProcess)
 
        Cursor.Current = Cursors.WaitCursor
-       [Global].jMove=0
+       [Global].CurrentMove_Set(0)
        SetBuildup()
      End If
    End If
@@ -292,7 +292,8 @@ end sub
      ProposeViewCenter([Global].CurrentMove.Pos(),TRUE, FALSE)
    End If
  
-   [Global].CurrentTurn = NextTurn([Global].CurrentMove.Kind) 'must come before DrawMoveNumber
+   ' At move 0 the game's first player is to move: White after handicap stones, else Black.
+   [Global].CurrentTurn = If([Global].jMove = 0 AndAlso [Global].GetStartTurn() = [Global].Movekind.White, [Global].Movekind.White, NextTurn([Global].CurrentMove.Kind)) 'must come before DrawMoveNumber
    ShowTurn()
    DrawMoveNumber(TRUE)
    ParseMarkup([Global].CurrentMove.Markup)
@@ -563,6 +564,7 @@ end sub
        TimeDisplayForPlayer(v_player).Text = Time2Display(used_Time)
      Case [Global].TimingModeType.Standard   
        timeLeft = [Global].TotalTime(v_player).Subtract(used_Time)
+       If timeLeft >= System.TimeSpan.FromTicks(0) Then [Global].PositiveTime(v_player) = TRUE
        If (timeLeft < System.TimeSpan.FromTicks(0)) AndAlso [Global].PositiveTime(v_player) Then
          ' The flag is cleared before the modal box, so ticks while it is open raise no second
          ' alert.

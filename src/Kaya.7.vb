@@ -291,10 +291,10 @@ Partial Public Class Kaya
         If LabelBegin > 0 Then
             LabelEnd = InStr(LabelBegin + 1, CurrentMove.Markup, "]")
             If LabelEnd > 0 Then
-                LabelLength = LabelEnd - LabelBegin
-                GetLabel = Mid(CurrentMove.Markup, LabelBegin + 1, LabelLength)
+                LabelLength = LabelEnd - LabelBegin - 6
+                GetLabel = Mid(CurrentMove.Markup, LabelBegin + 6, LabelLength)
             Else
-                GetLabel = Mid(CurrentMove.Markup, LabelBegin + 1)
+                GetLabel = Mid(CurrentMove.Markup, LabelBegin + 6)
             End If
         Else
             GetLabel = "@"  'Greetings from Xmen

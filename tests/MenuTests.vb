@@ -36,6 +36,26 @@ Public Class MenuTests
     End Sub
 
     <Fact>
+    Public Sub UndoOfTheFirstMoveGivesTheFirstPlayerTheTurn()
+        Dim k As Kaya = Shown(WelcomeChoice_.Record)
+        Play(k, "dd")
+        k.miUndo.PerformClick()
+        Play(k, "dd")
+        Assert.Equal(FieldType.Black, Board(3, 3))
+        Close(k)
+        Dim first As FieldType
+        FromWelcome(Function(f) f.btnWelcomeRecord,
+                    Sub(g)
+                        Play(g, "jj")
+                        g.miUndo.PerformClick()
+                        Play(g, "jj")
+                        first = Board(9, 9)
+                    End Sub,
+                    Sub(d) d.cbxHA.Text = "3")
+        Assert.Equal(FieldType.White, first)
+    End Sub
+
+    <Fact>
     Public Sub ClockStopsResumesAndTakesTimers()
         Dim k As Kaya = Shown(WelcomeChoice_.Play)
         Play(k, "dd")
@@ -63,9 +83,17 @@ Public Class MenuTests
         Using b As New Boxes()
             k.DisplayTime(Movekind.Black)
             k.DisplayTime(Movekind.Black)
-            Assert.Equal({"Black lost by timeout"}, b.Texts)
+            Assert.Equal("-0:01", k.lblTime1.Text)
+            b.OnDialog = Sub(d)
+                             CType(d, SetIndividualTimers).numudBlack.Value = 5
+                             CType(d, SetIndividualTimers).btnOK.PerformClick()
+                         End Sub
+            k.miIndividualTimes.PerformClick()
+            Assert.StartsWith("3:5", k.lblTime1.Text)
+            UsedTime(Movekind.Black) = TimeSpan.FromMinutes(6)
+            k.DisplayTime(Movekind.Black)
+            Assert.Equal({"Black lost by timeout", "Black lost by timeout"}, b.Texts)
         End Using
-        Assert.Equal("-0:01", k.lblTime1.Text)
         Assert.Equal("75:05", k.Time2Display(New TimeSpan(1, 15, 5)))
         Close(k)
     End Sub
@@ -95,6 +123,7 @@ Public Class MenuTests
         k.miMarkupTR.PerformClick()
         Play(k, "cc")
         Assert.Equal("LB[aa:A]LB[bb:B]TR[cc]", CurrentMove.Markup)
+        Assert.Equal("B", k.GetLabel(1, 1))
         Play(k, "cc")
         k.miMarkLabel.PerformClick()
         Play(k, "aa")

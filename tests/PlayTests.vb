@@ -60,4 +60,12 @@ Public Class PlayTests
         Assert.Contains(";W[jj]", file)
     End Sub
 
+    <Fact>
+    Public Sub BuildCyclesEachPointOnItsOwn()
+        Dim k As Kaya = Shown(WelcomeChoice_.Build)
+        Play(k, "cc", "cc", "gg", "gg")
+        Assert.Equal({FieldType.White, FieldType.Black}, {Board(2, 2), Board(6, 6)})
+        Close(k)
+    End Sub
+
 End Class

@@ -59,7 +59,7 @@ Public Class RecordTests
         Dim k As Kaya = Shown(WelcomeChoice_.Record)
         RootNode.PB = "Ann"
         Play(k, "dd", "jd")
-        Using b As New Boxes(Typing("a]b:c"))
+        Using b As New Boxes(Typing("a]b:c\d"))
             k.miComment.PerformClick()
             AlwaysAsk_Autosave = True
             NameIsDefault = True
@@ -70,7 +70,7 @@ Public Class RecordTests
         IO.File.Delete(GameFileNameAndPath)
         Assert.StartsWith("(;GM[1]FF[4]AP[Miniban: 0.6.0831.12]SZ[19]", file)
         Assert.Contains("PB[Ann]", file)
-        Assert.Contains(";B[dd]" & Environment.NewLine & ";W[jd]C[a\]b\:c]" & Environment.NewLine & ")", file)
+        Assert.Contains(";B[dd]" & Environment.NewLine & ";W[jd]C[a\]b\:c\\d]" & Environment.NewLine & ")", file)
         Close(k)
     End Sub
 
