@@ -564,8 +564,9 @@ end sub
        TimeDisplayForPlayer(v_player).Text = Time2Display(used_Time)
      Case [Global].TimingModeType.Standard   
        timeLeft = [Global].TotalTime(v_player).Subtract(used_Time)
-       If timeLeft >= System.TimeSpan.FromTicks(0) Then [Global].PositiveTime(v_player) = TRUE
-       If (timeLeft < System.TimeSpan.FromTicks(0)) AndAlso [Global].PositiveTime(v_player) Then
+       If timeLeft >= System.TimeSpan.FromTicks(0) Then
+         [Global].PositiveTime(v_player) = TRUE
+       ElseIf [Global].PositiveTime(v_player) Then
          ' The flag is cleared before the modal box, so ticks while it is open raise no second
          ' alert.
          [Global].PositiveTime(v_player) = FALSE
