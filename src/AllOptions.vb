@@ -226,6 +226,7 @@ Public Class AllOptions
             Case "", "unlimited"
 
                 TimingMode = TimingModeType.None
+                RootNode.TM = 0
 
                 'only truly fair mode
             Case Else
@@ -255,6 +256,8 @@ Public Class AllOptions
         RootNode.EV = cbxEV.Text
         RootNode.PC = cbxPC.Text
         RootNode.DT = cbxDT.Text
+        RootNode.RO = cbxRO.Text
+        RootNode.RE = cbxRE.Text
 
     End Sub
 
@@ -286,8 +289,8 @@ Public Class AllOptions
     Private Sub GameOptions_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
 
         Windows.Forms.Cursor.Current = Cursors.WaitCursor
-        ' PullValues runs on every close, whatever the result.
-        PullValues()
+        ' Only a close that isn't a Cancel writes the dialog's values back to the record.
+        If Not Cancelled Then PullValues()
         ' The result follows the Cancelled flag, so any close that doesn't go through a Cancel
         ' button reports OK.
         Me.DialogResult = Switch(Cancelled = False, Windows.Forms.DialogResult.OK, Cancelled = True, Windows.Forms.DialogResult.Cancel)
@@ -407,7 +410,7 @@ Public Class AllOptions
 
                 If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
                     'Add it to the end of the list and display it
-                    cbx.SelectedItem = cbx.Items.Add(dlg.tb1.Text)
+                    cbx.SelectedIndex = cbx.Items.Add(dlg.tb1.Text)
                     cbx.Text = dlg.tb1.Text
                 Else
                     'Cancel, we want the standard value
@@ -426,7 +429,7 @@ Public Class AllOptions
 
                 ' The "<owner>" placeholder is replaced by the actual owner name, which is added
                 ' to the list.
-                cbx.SelectedItem = cbx.Items.Add(OwnerName)
+                cbx.SelectedIndex = cbx.Items.Add(OwnerName)
                 cbx.Text = OwnerName
 
         End Select

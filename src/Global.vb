@@ -510,8 +510,9 @@ Public Module [Global] '--------------------------------------------------------
 
     ''' <summary>
     ''' An empty value omits the property altogether. A value that already starts with "[" is taken
-    ''' as bracketed, e.g. "[dd][pp]" gives "AB[dd][pp]". Numeric ToString values are never empty,
-    ''' so HA[0] and similar are always written.
+    ''' as bracketed, e.g. "[dd][pp]" gives "AB[dd][pp]"; any other is escaped as a comment is, so
+    ''' "a]b" gives "GN[a\]b]". Numeric ToString values are never empty, so HA[0] and similar are
+    ''' always written.
     ''' </summary>
     Public Function PropAndValue(ByVal v_prop As String, ByVal v_value As String) As String
         If v_value = "" Then
@@ -519,7 +520,7 @@ Public Module [Global] '--------------------------------------------------------
         ElseIf v_value.Chars(0) = "["c Then
             Return String.Format("{0}{1}", v_prop, v_value)
         Else
-            Return String.Format("{0}[{1}]", v_prop, v_value)
+            Return String.Format("{0}[{1}]", v_prop, CommentEscape(v_value))
         End If
     End Function
 
@@ -585,13 +586,12 @@ Public Module [Global] '--------------------------------------------------------
             writer.Write(PropAndValue("GC", RootNode.GC))
             writer.Write(PropAndValue("HA", RootNode.HA.ToString()))
             writer.Write(PropAndValue("KM", RootNode.KM))
-            writer.Write(PropAndValue("OT", RootNode.OT))
+            If TimingMode <> TimingModeType.Individual Then writer.Write(PropAndValue("OT", RootNode.OT))
             writer.Write(PropAndValue("RE", RootNode.RE))
             writer.Write(PropAndValue("RU", RootNode.RU))
             Select Case TimingMode
                 Case TimingModeType.Standard
                     writer.Write(PropAndValue("TM", RootNode.TM.ToString()))
-                    writer.Write(PropAndValue("OT", RootNode.OT))
                 Case TimingModeType.Individual
                     writer.Write("OT[individual]")
                     writer.Write(PropAndValue("BL", RootNode.BL.ToString()))
@@ -599,7 +599,7 @@ Public Module [Global] '--------------------------------------------------------
                     writer.Write(PropAndValue("QB", RootNode.QB.ToString()))
                     writer.Write(PropAndValue("WL", RootNode.WL.ToString()))
                     writer.Write(PropAndValue("OW", RootNode.OW.ToString()))
-                    writer.Write(PropAndValue("OT", RootNode.OT.ToString()))
+                    writer.Write(PropAndValue("QW", RootNode.QW.ToString()))
             End Select
             writer.Write(PropAndValue("AB", Group2Str(RootNode_AB)))
             writer.Write(PropAndValue("AW", Group2Str(RootNode_AW)))
@@ -970,7 +970,7 @@ Public Module [Global] '--------------------------------------------------------
     ''' MsgBoxResult comes back as Object.
     ''' </summary>
     Public Function ErrorMsg(ByVal v_message As String, ByVal v_style As MsgBoxStyle, ByVal v_sender As String) As Object
-        If v_message.Length > 252 Then
+        If v_message.Length > 259 Then
             v_message = v_message.Substring(0, 128) & "..." & Right(v_message, 128)
         End If
         Return MsgBox(v_message, v_style, v_sender)

@@ -686,7 +686,7 @@ Partial Public Class Kaya
     End Function
 
     Function Xgm2mb(ByVal v_Xgm As Short) As Integer
-        Return CInt(Xmb_gm * v_Xgm + Ymb_gm_2)
+        Return CInt(Xmb_gm * v_Xgm + Xmb_gm_2)
     End Function
     Function Ygm2mb(ByVal v_Ygm As Short) As Integer
         Return CInt(Ymb_gm * v_Ygm + Ymb_gm_2)
@@ -720,7 +720,7 @@ Partial Public Class Kaya
         local_brush = New SolidBrush(local_forecolour)
         ' Font and brush are made on every call and disposed below, so repeated labels do not hold
         ' on to GDI handles.
-        local_font = New Font("System", FontSize, local_fontstyle)
+        local_font = New Font("System", v_size, local_fontstyle)
 
         GobanGraphics.DrawString(v_label, local_font, local_brush, Xpx, Ypx)
 

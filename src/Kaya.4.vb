@@ -86,6 +86,7 @@ Partial Public Class Kaya
             .FillEllipse(MemberBrush, r2)
             pntGobanPen = New System.Drawing.Pen(Color.Black)
             .DrawEllipse(pntGobanPen, r2)
+            pntGobanPen.Dispose()
           Case FieldType.Empty
           Case FieldType.Hoshi
             .FillEllipse(MemberBrush, r4)
@@ -125,6 +126,7 @@ Partial Public Class Kaya
             .DrawLine(MiniGobanPen, x_mb - Xmb_gm_2, y_mb, x_mb + Xmb_gm_2, y_mb)
         End Select
       End With
+      MiniGobanPen.Dispose()
       If v_forcedisplay Then
         MiniGoban.Invalidate(r_mb)
       End If
@@ -327,7 +329,7 @@ Partial Public Class Kaya
           Else
             ix = FindNext(Searchable_.Unravel, MouseDownAt, SearchDir_.BackwardOnly)
           End If
-          If ix > 0 Then
+          If ix > 0 AndAlso (v_ft = FieldType.Empty OrElse v_ft = FieldType.Hoshi) Then
             v_move = GetMove(ix)
             SetAt(v_move.Pos, FieldType.Empty)
             v_move.SetPos(v_bp)

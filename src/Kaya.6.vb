@@ -148,8 +148,8 @@ Partial Public Class Kaya
         If inputform.ShowDialog() = DialogResult.OK Then
             CurrentMove.Comment = inputform.tb1.Text
             Moves(jMove) = CurrentMove
+            Dirty = True
         End If
-        Dirty = True
         ShowComment()
     End Sub
 

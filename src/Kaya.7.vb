@@ -304,11 +304,11 @@ Partial Public Class Kaya
     Sub NudgeStone(ByVal v_dir As Direction)
         'We will remove the stone here and move it to "+1 place" in the direction "v_dir"
         If NotOnBoard(CurrentMove.Pos) Then Exit Sub 'a pass has no stone
-        SetAt(CurrentMove.Pos, FieldType.Empty)
 
-        ' The old field is cleared before the new position is worked out.
+        ' The old field is cleared only once the new position is known to be free on the board.
         Dim NewPos As BoardPosition = CurrentMove.Pos.Add(bvDirections(CInt(v_dir)))
-        If NotOnBoard(NewPos) Then Exit Sub
+        If NotOnBoard(NewPos) OrElse Board(NewPos.Xgm, NewPos.Ygm) <> FieldType.Empty Then Exit Sub
+        SetAt(CurrentMove.Pos, FieldType.Empty)
         CurrentMove.SetPos(NewPos)
         SetAt(NewPos, ToFieldType(CurrentMove.Kind))
         DrawMoveNumber(True)

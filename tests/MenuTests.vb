@@ -28,10 +28,18 @@ Public Class MenuTests
         Assert.Equal(TapModeType.Record, TapMode)
         k.NudgeStone(Direction.Right)
         Assert.Equal({FieldType.Empty, FieldType.White}, {Board(9, 3), Board(10, 3)})
+        k.miAdjustStone.PerformClick()
+        Drag(k, 4, 4, 10, 3)
+        Assert.Equal({FieldType.Black, FieldType.White}, {Board(4, 4), Board(10, 3)})
         Play(k, "ba", "ca", "ab", "db", "bc", "cc", "kk", "bb", "cb", "qq", "pq")
         Assert.True(k.miTakeKo.Enabled)
         k.miTakeKo.PerformClick()
         Assert.Equal({FieldType.White, FieldType.Empty}, {Board(1, 1), Board(2, 1)})
+        k.NudgeStone(Direction.Left)
+        Assert.Equal({FieldType.Black, FieldType.White}, {Board(0, 1), Board(1, 1)})
+        Play(k, "sa")
+        k.NudgeStone(Direction.Right)
+        Assert.Equal(FieldType.Black, Board(18, 0))
         Close(k)
     End Sub
 

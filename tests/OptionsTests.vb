@@ -10,8 +10,11 @@ Public Class OptionsTests
         Assert.Equal({"6", "d", "NR", "", "40"}, {d.cbxBR.Text, d.cbxBR_kdp.Text, d.cbxWR.Text, d.cbxWR_kdp.Text, d.cbxTM.Text})
         d.cbxBR_kdp.Text = "k"
         d.cbxTM.Text = "90s"
+        d.cbxRO.Text = "3"
+        d.cbxRE.Text = "B+R"
         d.PullValues()
         Assert.Equal("6k", RootNode.BR)
+        Assert.Equal({"3", "B+R"}, {RootNode.RO, RootNode.RE})
         Assert.Equal(90, RootNode.TM)
         d.cbxTM.Text = "15"
         d.PullValues()
@@ -20,6 +23,7 @@ Public Class OptionsTests
         d.cbxTM.Text = "unlimited"
         d.PullValues()
         Assert.Equal(TimingModeType.None, TimingMode)
+        Assert.Equal(0, RootNode.TM)
     End Sub
 
     <Fact>

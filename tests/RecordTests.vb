@@ -6,8 +6,12 @@ Public Class RecordTests
         Using b As New Boxes(Sub(d) CType(d, AllOptions).btnOK.PerformClick())
             Play(k, "dd", "jd")
             k.miGameOptions.PerformClick()
-            b.OnDialog = Sub(d) CType(d, AllOptions).btnCancel.PerformClick()
+            b.OnDialog = Sub(d)
+                             CType(d, AllOptions).tbGN.Text = "edited"
+                             CType(d, AllOptions).btnCancel.PerformClick()
+                         End Sub
             k.miGameOptions.PerformClick()
+            Assert.Equal("", RootNode.GN)
             Play(k, "dd")
             Assert.Equal(2, jMove)
             Assert.Equal(FieldType.White, Board(9, 3))
@@ -58,6 +62,7 @@ Public Class RecordTests
     Public Sub SaveWritesTheGameAsSgf()
         Dim k As Kaya = Shown(WelcomeChoice_.Record)
         RootNode.PB = "Ann"
+        RootNode.GN = "Cup [final]"
         Play(k, "dd", "jd")
         Using b As New Boxes(Typing("a]b:c\d"))
             k.miComment.PerformClick()
@@ -69,8 +74,11 @@ Public Class RecordTests
         Dim file As String = IO.File.ReadAllText(GameFileNameAndPath)
         IO.File.Delete(GameFileNameAndPath)
         Assert.StartsWith("(;GM[1]FF[4]AP[Miniban: 0.6.0831.12]SZ[19]", file)
-        Assert.Contains("PB[Ann]", file)
+        Assert.Contains("GN[Cup [final\]]PB[Ann]", file)
         Assert.Contains(";B[dd]" & Environment.NewLine & ";W[jd]C[a\]b\:c\\d]" & Environment.NewLine & ")", file)
+        TimingMode = TimingModeType.Standard
+        Assert.Single(Regex.Matches(Saved(), "OT\["))
+        TimingMode = TimingModeType.None
         Close(k)
     End Sub
 
