@@ -307,7 +307,7 @@ Partial Public Class Kaya
 
         ' The old field is cleared only once the new position is known to be free on the board.
         Dim NewPos As BoardPosition = CurrentMove.Pos.Add(bvDirections(CInt(v_dir)))
-        If NotOnBoard(NewPos) OrElse Board(NewPos.Xgm, NewPos.Ygm) <> FieldType.Empty Then Exit Sub
+        If ExtendedBoard(NewPos) <> FieldType.Empty Then Exit Sub 'off the board is Border
         SetAt(CurrentMove.Pos, FieldType.Empty)
         CurrentMove.SetPos(NewPos)
         SetAt(NewPos, ToFieldType(CurrentMove.Kind))
