@@ -111,16 +111,16 @@ Public Class AllOptions
         ' added to the list.
         PushValue(RootNode.PB, cbxPB, True)
         PushValue(OwnerName, cbxPB, False)
-        PushValue("<other>", cbxPB, False)
+        PushValue(l_other, cbxPB, False)
 
         PushValue(RootNode.PW, cbxPW, True)
         PushValue(OwnerName, cbxPW, False)
-        PushValue("<other>", cbxPW, False)
+        PushValue(l_other, cbxPW, False)
 
         PushValue(RootNode.US, cbxUS, True)
         PushValue(OwnerName & " w/ Miniban", cbxUS, False)
         PushValue("both players w/ Miniban", cbxUS, False)
-        PushValue("<other>", cbxUS, False)
+        PushValue(l_other, cbxUS, False)
 
         ' The Text properties are passed ByRef, so VB writes the parsed parts back into the combo
         ' boxes when the call returns.
@@ -382,7 +382,7 @@ Public Class AllOptions
 
         Select Case cbx.Text
 
-            Case "<other>"
+            Case l_other
 
                 Select Case cbx.DisplayMember
 
@@ -420,7 +420,7 @@ Public Class AllOptions
                     cbx.Text = std
                 End If
 
-            Case "<owner>"
+            Case l_owner
 
                 'Let the user know what we'll put in is not the value actually in the file (note we don't do this
                 ' in the <other> case -- it would almost certainly totally confuse them)

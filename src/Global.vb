@@ -481,8 +481,7 @@ Public Module [Global] '--------------------------------------------------------
         If v_mv.Comment <> "" Then
             s = s & "C[" & CommentEscape(v_mv.Comment) & "]"
         End If
-        ' Bit value 16 of NodeAnn, the same value as HO_bits, produces HO[].
-        If (v_mv.NodeAnn And 16) <> 0 Then
+        If (v_mv.NodeAnn And HO_bits) <> 0 Then
             s &= "HO[]"
         End If
         ' Only the low four bits count: 1 gives BM[1], 2 or 3 give BM[2], 5-7 give DO, 9-11 give
@@ -570,7 +569,7 @@ Public Module [Global] '--------------------------------------------------------
             End If
             ' CreateText replaces any existing file of that name.
             writer = IO.File.CreateText(GameFileNameAndPath)
-            writer.Write("(;GM[1]FF[4]AP[Miniban: 0.6.0831.12]")
+            writer.Write("(;GM[1]FF[4]AP[Miniban: " & MyProductVersion & "]")
             writer.WriteLine("SZ[{0}]", RootNode.SZ.ToString())
             writer.Write(PropAndValue("GN", RootNode.GN))
             writer.Write(PropAndValue("PB", RootNode.PB))

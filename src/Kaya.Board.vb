@@ -542,8 +542,8 @@ Partial Public Class Kaya
         Else
           Select Case MsgBox(String.Format("suicide move encountered. Retry=mark as hotspot. Move #= {0}", jMove), MsgBoxStyle.AbortRetryIgnore)
             Case MsgBoxResult.Abort : System.Diagnostics.Debugger.Break()
-            ' Bit &H10 of NodeAnn is the hotspot flag. The other bits are kept.
-            Case MsgBoxResult.Retry : CurrentMove.NodeAnn = CByte(CurrentMove.NodeAnn Or &H10) 'set hotspot flag
+            ' The other bits of NodeAnn are kept.
+            Case MsgBoxResult.Retry : CurrentMove.NodeAnn = CurrentMove.NodeAnn Or HO_bits 'set hotspot flag
             Case Else
           End Select
         End If

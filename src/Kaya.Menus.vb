@@ -28,9 +28,9 @@ Partial Public Class Kaya
                 AdjustGobanSize()
                 Select Case PreviousTapMode
                     Case TapModeType.Unravel
-                        DrawSituation(1000)
+                        DrawSituation(MaxMoves)
                     Case TapModeType.Build
-                        DrawSituation(1000)
+                        DrawSituation(MaxMoves)
                         'if new game and new variation
                         If NoRealMoveYet() Then
                             ' After building with no real move, the side to move is the opposite
@@ -216,9 +216,8 @@ Partial Public Class Kaya
                 ' The root node at jMove 0 takes no node or move annotations.
                 If jMove > 0 Then
                     EnableMarkupFunctions(True)
-                    ' Bit 16 of NodeAnn is the HO flag. Only one of the two HO buttons is visible,
-                    ' and it shows the flag's state.
-                    miMarkHO.Checked = ((CurrentMove.NodeAnn And 16) <> 0)
+                    ' Only one of the two HO buttons is visible, and it shows the flag's state.
+                    miMarkHO.Checked = ((CurrentMove.NodeAnn And HO_bits) <> 0)
                     If miMarkHO.Checked Then
                         btnMarkHO_1.Visible = True
                         btnMarkHO.Visible = False
@@ -315,8 +314,8 @@ Partial Public Class Kaya
     Private Sub MarkHO_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles _
         miMarkHO.Click, btnMarkHO.Click, _
         btnMarkHO_1.Click
-        ' Xor flips only bit 16 and keeps the other NodeAnn bits.
-        CurrentMove.NodeAnn = CurrentMove.NodeAnn Xor 16
+        ' Xor flips only the HO bit and keeps the other NodeAnn bits.
+        CurrentMove.NodeAnn = CurrentMove.NodeAnn Xor HO_bits
         Moves(jMove) = CurrentMove
         UpdateAnnotationBtn()
     End Sub
@@ -361,7 +360,7 @@ Partial Public Class Kaya
 
     Private Sub miAbout_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miAbout.Click
         MsgBox( _
-            "Version 0.6.0831.12" & vbCrLf & _
+            "Version " & MyProductVersion & vbCrLf & _
             "(c) 2003 Jane Doe" & vbCrLf & _
             "http://www.go-author.example/s/en/go.htm" & vbCrLf & _
             "Unreleased evaluation version. All rights reserved." & vbCrLf, , _
@@ -518,7 +517,7 @@ Partial Public Class Kaya
     End Sub
 
 
-    Function LoadFile(Optional ByVal v_ReplayTo As Integer = 1000) As Boolean
+    Function LoadFile(Optional ByVal v_ReplayTo As Integer = MaxMoves) As Boolean
         Dim l_tr As StreamReader
         Dim l_x As String
         Dim l_total As String
@@ -527,7 +526,7 @@ Partial Public Class Kaya
         Dim l_msg As MsgBoxResult
 
         Dim l_dlg As New OpenFileDialog
-        l_dlg.Filter = "Games|*.sgf"
+        l_dlg.Filter = MyFileFormats
         l_msg = AskToSave()
 
         ' A Cancel in the save prompt keeps the current game and its Dirty state.
@@ -605,7 +604,7 @@ Partial Public Class Kaya
         'clearboard
         For ii = 0 To BoardSizeXYgm_1
             For jj = 0 To BoardSizeXYgm_1
-                SetAt(ii, jj, 0)
+                SetAt(ii, jj, FieldType.Empty)
             Next
         Next
 

@@ -248,12 +248,12 @@ end sub
    Check5Lives([Global].CurrentMove)
  End Sub
 
- Public Sub DrawSituation(optional ByVal v_MoveIndex As Integer = 1000)
+ Public Sub DrawSituation(optional ByVal v_MoveIndex As Integer = [Global].MaxMoves)
 
    Dim v_IteraOne As Boolean
    
    ' A step of exactly one move draws incrementally. Going back rebuilds from move 0, because
-   ' positions are only built forward. Indices past the end, including the default 1000, clamp to
+   ' positions are only built forward. Indices past the end, including the default MaxMoves, clamp to
    ' the last move.
    If v_MoveIndex = LastDrawnSituation+1 Then
      v_IteraOne = TRUE
@@ -347,7 +347,7 @@ end sub
    If v_str = "|<" Then
      GotoMove(0)
    ElseIf v_str = ">|" Then 
-     GotoMove(1000)
+     GotoMove([Global].MaxMoves)
    ElseIf v_str = "<<" Then
      ' Only the lower end is clamped here; DrawSituation clamps the upper end.
      GotoMove(Math.Max(0,[Global].jMove - 10))
@@ -383,7 +383,7 @@ end sub
        ' comment.
        Return If("" <> v_mv.Comment, InStr(v_mv.Comment, CStr(v_param)) > 0, FALSE)
      Case Kaya.Searchable_.HO
-       Return [Global].FlagMatch(v_mv.NodeAnn, 16, 16)
+       Return [Global].FlagMatch(v_mv.NodeAnn, [Global].HO_bits, [Global].HO_bits)
      Case Kaya.Searchable_.MoveAnno
        Return v_mv.MoveAnn <> 0
      Case Kaya.Searchable_.Unravel
@@ -450,7 +450,7 @@ end sub
    GotoMove(0)
  End Sub
  Private Sub miGotoEnd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miGotoEnd.Click
-   GotoMove(1000)
+   GotoMove([Global].MaxMoves)
  End Sub
  Private Sub miGotoComment_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miGotoComment.Click
    ' SearchString is kept for the "< and >" buttons set below.
@@ -564,7 +564,7 @@ end sub
        TimeDisplayForPlayer(v_player).Text = Time2Display(used_Time)
      Case [Global].TimingModeType.Standard   
        timeLeft = [Global].TotalTime(v_player).Subtract(used_Time)
-       If timeLeft >= System.TimeSpan.FromTicks(0) Then
+       If timeLeft >= System.TimeSpan.Zero Then
          [Global].PositiveTime(v_player) = TRUE
        ElseIf [Global].PositiveTime(v_player) Then
          ' The flag is cleared before the modal box, so ticks while it is open raise no second

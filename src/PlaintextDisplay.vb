@@ -5,7 +5,7 @@ Public Class PlaintextDisplay
     Sub New()
         MyBase.New()
         InitializeComponent()
-        Call Me.DisplayFile("\Program Files\Miniban\discover.txt")
+        Call Me.DisplayFile(ProgramPath & "discover.txt")
     End Sub
     Public Sub DisplayFile(ByVal v_fina As String)
         Dim f_line As String

@@ -5,8 +5,8 @@ Imports System.IO
 Module Players
 
     Public Function GetOwner(ByVal v_ask As Boolean) As String
-        If File.Exists("\Program Files\Miniban\players.ini") Then
-            Dim f_sr As StreamReader = File.OpenText("\Program Files\Miniban\players.ini")
+        If File.Exists(ProgramPath & "players.ini") Then
+            Dim f_sr As StreamReader = File.OpenText(ProgramPath & "players.ini")
             [Global].OwnerName = f_sr.ReadLine
             If [Global].OwnerName = "" Or [Global].OwnerName = Nothing Then
                 [Global].OwnerName = f_sr.ReadLine
@@ -24,7 +24,7 @@ Module Players
                 ' Cancelling the box gives an empty string, which is still saved.
                 [Global].OwnerName = InputBox("How would you like your own name to appear in game files?", "Owner name", [Global].OwnerName)
                 ' create file
-                Dim f_sw As StreamWriter = File.CreateText("\Program Files\Miniban\players.ini")
+                Dim f_sw As StreamWriter = File.CreateText(ProgramPath & "players.ini")
                 f_sw.WriteLine([Global].OwnerName)
                 f_sw.Close()
                 Return [Global].OwnerName

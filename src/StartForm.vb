@@ -25,7 +25,7 @@ Public Class StartForm
         Select Case WelcomeChoice
             Case WelcomeChoice_.Record, WelcomeChoice_.Build
                 ' Any of these placeholder values leaves US unchanged.
-                If Not (OwnerName = Nothing) And Not (OwnerName = "") And Not (OwnerName = "<owner>") And Not (OwnerName = "(undefined)") Then
+                If Not (OwnerName = Nothing) And Not (OwnerName = "") And Not (OwnerName = l_owner) And Not (OwnerName = "(undefined)") Then
                     RootNode.US = OwnerName + " w/ Miniban"
                 End If
             Case WelcomeChoice_.Play
