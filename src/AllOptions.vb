@@ -87,7 +87,7 @@ Public Class AllOptions
 
     Public Sub PushValues()
 
-        Dim i_tmp As Integer
+        Dim i_slash As Integer
 
         'Push all values from the main struct to the dialog
 
@@ -174,12 +174,12 @@ Public Class AllOptions
         PushValue(RootNode.RE, cbxRE, True)
 
         'Filenames
-        i_tmp = InStrRev(GameFileNameAndPath, "\")
-        ' "\Games\a.sgf" gives i_tmp = 7, so the name is "a.sgf" and the folder is "\Games". With
-        ' no backslash, i_tmp is 0 and the whole string becomes the name.
-        tbFina.Text = Mid(GameFileNameAndPath, i_tmp + 1)
-        If i_tmp > 0 Then
-            tbDir.Text = Mid(GameFileNameAndPath, 1, i_tmp - 1)
+        i_slash = InStrRev(GameFileNameAndPath, "\")
+        ' "\Games\a.sgf" gives i_slash = 7, so the name is "a.sgf" and the folder is "\Games". With
+        ' no backslash, i_slash is 0 and the whole string becomes the name.
+        tbFina.Text = Mid(GameFileNameAndPath, i_slash + 1)
+        If i_slash > 0 Then
+            tbDir.Text = Mid(GameFileNameAndPath, 1, i_slash - 1)
         Else
             tbDir.Text = ""
         End If
@@ -335,7 +335,6 @@ Public Class AllOptions
     Public Function StandardValue(ByVal v_name As String) As String
 
         Dim t_standard As String
-        Dim i_tmp As Integer
         Dim t_tmp As String
 
         'Returns the standard value for variable (value in a timing choice replaced by "unlimited" if 0)
@@ -350,8 +349,7 @@ Public Class AllOptions
             Case "TM"
                 ' Whole minutes, so 2700 gives "45". Anything under 60 seconds gives "0", which is
                 ' shown as "unlimited".
-                i_tmp = RootNode.TM \ 60
-                t_tmp = i_tmp.ToString
+                t_tmp = (RootNode.TM \ 60).ToString
                 If t_tmp = "0" Then
                     t_standard = "unlimited"
                 Else

@@ -51,8 +51,8 @@ Partial Public Class Kaya
     Dim pntGobanPen As System.Drawing.Pen
     Dim x, y As Int32
     Dim MemberBrush As SolidBrush
-    Dim r4 As Rectangle
-    Dim r2 As Rectangle
+    Dim r_hoshi As Rectangle
+    Dim r_cell As Rectangle
     Dim xbr_2, ybr_2 As Int32 'border rectangle
 
     Dim MiniGobanPen As System.Drawing.Pen
@@ -73,23 +73,23 @@ Partial Public Class Kaya
       ybr_2 = (Ypx_gm - HoshiSizeXYpx + 1) \ 2
       x = Xgm2px(Xgm) - Xpx_gm_2
       y = Ygm2px(Ygm) - Ypx_gm_2
-      r2 = New Rectangle(CInt(x), CInt(y), CInt(Xpx_gm), CInt(Ypx_gm))
-      r4 = New Rectangle(x:=r2.X + xbr_2, y:=r2.Y + ybr_2, Width:=HoshiSizeXYpx, Height:=HoshiSizeXYpx)
+      r_cell = New Rectangle(CInt(x), CInt(y), CInt(Xpx_gm), CInt(Ypx_gm))
+      r_hoshi = New Rectangle(x:=r_cell.X + xbr_2, y:=r_cell.Y + ybr_2, Width:=HoshiSizeXYpx, Height:=HoshiSizeXYpx)
       With GobanGraphics
         If v_clear Then
-          .FillRectangle(GobanBrush, r2)
+          .FillRectangle(GobanBrush, r_cell)
         End If
         Select Case v_elt
           Case FieldType.Black
-            .FillEllipse(MemberBrush, r2)
+            .FillEllipse(MemberBrush, r_cell)
           Case FieldType.White
-            .FillEllipse(MemberBrush, r2)
+            .FillEllipse(MemberBrush, r_cell)
             pntGobanPen = New System.Drawing.Pen(Color.Black)
-            .DrawEllipse(pntGobanPen, r2)
+            .DrawEllipse(pntGobanPen, r_cell)
             pntGobanPen.Dispose()
           Case FieldType.Empty
           Case FieldType.Hoshi
-            .FillEllipse(MemberBrush, r4)
+            .FillEllipse(MemberBrush, r_hoshi)
         End Select
       End With
       Select Case Markup(Xgm, Ygm)
@@ -98,16 +98,16 @@ Partial Public Class Kaya
           ' as given.
           If (v_text = "GetLabel") Then v_text = GetLabel(Xgm, Ygm)
           DrawLabel(Xgm, Ygm, v_text)
-          Goban.Invalidate(r2)
+          Goban.Invalidate(r_cell)
         Case Markup_.None
           ' Plain points are repainted only on request. DrawView_Mother relies on this to repaint
           ' once at the end.
           If v_forcedisplay Then
-            Goban.Invalidate(r2)
+            Goban.Invalidate(r_cell)
           End If
         Case Else
           DrawMarkup(Xgm, Ygm, x + Xpx_gm_2, y + Ypx_gm_2, False)
-          Goban.Invalidate(r2)
+          Goban.Invalidate(r_cell)
       End Select
     End If
 

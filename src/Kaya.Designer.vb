@@ -73,9 +73,9 @@ Partial Public Class Kaya
         Me.miMarkIT = New System.Windows.Forms.MenuItem
         Me.miMarkDO = New System.Windows.Forms.MenuItem
         Me.miComment = New System.Windows.Forms.MenuItem
-        Me.MenuItem2 = New System.Windows.Forms.MenuItem
+        Me.miMarkup = New System.Windows.Forms.MenuItem
         Me.miMarkLabel = New System.Windows.Forms.MenuItem
-        Me.MenuItem1 = New System.Windows.Forms.MenuItem
+        Me.msepMarkup1 = New System.Windows.Forms.MenuItem
         Me.miMarkupMA = New System.Windows.Forms.MenuItem
         Me.miMarkupSQ = New System.Windows.Forms.MenuItem
         Me.miMarkupRG = New System.Windows.Forms.MenuItem
@@ -333,7 +333,7 @@ Partial Public Class Kaya
         Me.menuReview.MenuItems.Add(Me.msepMode1)
         Me.menuReview.MenuItems.Add(Me.miMarkAs)
         Me.menuReview.MenuItems.Add(Me.miComment)
-        Me.menuReview.MenuItems.Add(Me.MenuItem2)
+        Me.menuReview.MenuItems.Add(Me.miMarkup)
         Me.menuReview.Text = "Edit"
         '
         'miUnravelMode
@@ -390,24 +390,24 @@ Partial Public Class Kaya
         '
         Me.miComment.Text = "Comment..."
         '
-        'MenuItem2
+        'miMarkup
         '
-        Me.MenuItem2.MenuItems.Add(Me.miMarkLabel)
-        Me.MenuItem2.MenuItems.Add(Me.MenuItem1)
-        Me.MenuItem2.MenuItems.Add(Me.miMarkupMA)
-        Me.MenuItem2.MenuItems.Add(Me.miMarkupSQ)
-        Me.MenuItem2.MenuItems.Add(Me.miMarkupRG)
-        Me.MenuItem2.MenuItems.Add(Me.miMarkupTR)
-        Me.MenuItem2.MenuItems.Add(Me.miMarkupCR)
-        Me.MenuItem2.Text = "Mark"
+        Me.miMarkup.MenuItems.Add(Me.miMarkLabel)
+        Me.miMarkup.MenuItems.Add(Me.msepMarkup1)
+        Me.miMarkup.MenuItems.Add(Me.miMarkupMA)
+        Me.miMarkup.MenuItems.Add(Me.miMarkupSQ)
+        Me.miMarkup.MenuItems.Add(Me.miMarkupRG)
+        Me.miMarkup.MenuItems.Add(Me.miMarkupTR)
+        Me.miMarkup.MenuItems.Add(Me.miMarkupCR)
+        Me.miMarkup.Text = "Mark"
         '
         'miMarkLabel
         '
         Me.miMarkLabel.Text = "Label"
         '
-        'MenuItem1
+        'msepMarkup1
         '
-        Me.MenuItem1.Text = "-"
+        Me.msepMarkup1.Text = "-"
         '
         'miMarkupMA
         '

@@ -61,9 +61,9 @@ Partial Public Class Kaya
                     ' sits a quarter cell below the centre and the apex half a cell above it.
                     Dim gmUp As Integer = CInt(0.433F * Ideal_gm)
                     Dim TRTop As New Point(v_Xpx, v_Ypx - [Global].Ypx_gm_2)
-                    Dim TRRigthDown As New Point(v_Xpx + gmUp, v_Ypx + [Global].Ypx_gm_2 \ 2)
+                    Dim TRRightDown As New Point(v_Xpx + gmUp, v_Ypx + [Global].Ypx_gm_2 \ 2)
                     Dim TRLeftDown As New Point(v_Xpx - gmUp, v_Ypx + [Global].Ypx_gm_2 \ 2)
-                    Dim TRPunten() As Point = {TRTop, TRRigthDown, TRLeftDown}
+                    Dim TRPunten() As Point = {TRTop, TRRightDown, TRLeftDown}
                     .DrawPolygon(ForeP, TRPunten)
                 Case Markup_.CR 'Cirkel:
                     ' With Ideal_gm 20, gmRad is CInt(6.6) = 7 and gmUp is CInt(2.898) = 3. The
@@ -207,7 +207,7 @@ Partial Public Class Kaya
 
     End Sub
 
-    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
+    Private Sub msepMarkup1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles msepMarkup1.Click
         Dim StartTime As Date = Now()
         Dim endTime As Date
         ' Val gives 0 for text that is not a number, so the loop then does not run.

@@ -1,11 +1,10 @@
 Imports System.IO
 Imports Microsoft.WindowsCE.Forms
-Imports MarkupType = System.Windows.Forms.MenuItem
 
 Partial Public Class Kaya
     Inherits System.Windows.Forms.Form
 
-    Sub SetTapMode(ByVal v_tm As TapModeType, ByRef r_s As MarkupType)
+    Sub SetTapMode(ByVal v_tm As TapModeType, ByRef r_s As MenuItem)
         ' Choosing the mode already active does nothing, so the layout is not rebuilt.
         If v_tm = TapMode Then Exit Sub
         ' Save the old mode before overwriting it. The Record branch below depends on which mode
@@ -81,7 +80,7 @@ Partial Public Class Kaya
 
     Private Sub SetTapMode_Object(ByVal v_tm As TapModeType, ByRef r_s As Object)
         ' The sender of a menu click must be a MenuItem. Any other object makes CType throw.
-        SetTapMode(v_tm, CType(r_s, MarkupType))
+        SetTapMode(v_tm, CType(r_s, MenuItem))
     End Sub
 
     Private Sub miRecordMode_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miRecordMode.Click

@@ -537,11 +537,11 @@ end sub
    ' Minutes are not wrapped at 60: 75 min 5 s shows "75:05".
    Return Fix(t.TotalMinutes).ToString() + ":" + t.Seconds.ToString("00")
  End Function
- Public Function Time2Display(ByVal t As System.TimeSpan, ByVal v_minus As Boolean) As String
+ Public Function Time2Display(ByVal t As System.TimeSpan, ByVal v_positive As Boolean) As String
    t = t.Duration()
-   ' No minus sign while v_minus is TRUE (time still positive). Otherwise the result is "-1:30"
+   ' No minus sign while v_positive is TRUE. Otherwise the result is "-1:30"
    ' and similar.
-   If v_minus Then
+   If v_positive Then
      Return Fix(t.TotalMinutes).ToString() + ":" + t.Seconds.ToString("00")
    Else
      Return "-" + Fix(t.TotalMinutes).ToString() + ":" + t.Seconds.ToString("00")

@@ -13,7 +13,7 @@ Partial Public Class Kaya
     Friend WithEvents btnAdjust As System.Windows.Forms.PictureBox
     Friend WithEvents miCoordinates As System.Windows.Forms.MenuItem
     Friend WithEvents miGotoAnything As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
+    Friend WithEvents miMarkup As System.Windows.Forms.MenuItem
     Friend WithEvents miFullWidth As System.Windows.Forms.MenuItem
     Friend WithEvents miMarkLabel As System.Windows.Forms.MenuItem
     Friend WithEvents miMarkupMA As System.Windows.Forms.MenuItem
@@ -21,5 +21,5 @@ Partial Public Class Kaya
     Friend WithEvents miMarkupRG As System.Windows.Forms.MenuItem
     Friend WithEvents miMarkupTR As System.Windows.Forms.MenuItem
     Friend WithEvents miMarkupCR As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents msepMarkup1 As System.Windows.Forms.MenuItem
 End Class
