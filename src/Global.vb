@@ -870,7 +870,7 @@ Public Module [Global] '--------------------------------------------------------
         RootNode.GC = ""
         RootNode.HA = 0
         RootNode.KM = CStr(6.5)
-        RootNode.OT = CStr(0)
+        RootNode.OT = "0"
         RootNode.RE = ""
         RootNode.RU = "AGA"
         RootNode.TM = 0
@@ -895,7 +895,7 @@ Public Module [Global] '--------------------------------------------------------
         RootNode.GC = ""
         RootNode.HA = 0
         RootNode.KM = ""
-        RootNode.OT = CStr(0)
+        RootNode.OT = "0"
         RootNode.RE = ""
         RootNode.RU = ""
         RootNode.TM = 0

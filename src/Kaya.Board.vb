@@ -5,13 +5,6 @@ Partial Public Class Kaya
   Inherits System.Windows.Forms.Form
 
 
-#Region "State machine for mouse actions"
-#End Region
-
-#Region " Windows Form Designer generated code "
-
-#End Region
-
   Public Function MoveAnn2Tag(ByVal v_ma As Byte) As String
     ' Only the low four bits choose the tag. The values 0, 4, 8 and 12 match no case and return
     ' Nothing.
@@ -66,14 +59,14 @@ Partial Public Class Kaya
 
     ' A point is drawn on the main board only if it lies less than DetailSizeXYgm_2 + 1 points
     ' from the view centre, unless the whole board is shown.
-    If WholeBoardDisplayed OrElse (System.Math.Abs(CShort(Xgm - CurrentViewCenter.Xgm)) < DetailSizeXYgm_2 + 1 AndAlso System.Math.Abs(CShort(Ygm - CurrentViewCenter.Ygm)) < DetailSizeXYgm_2 + 1) Then 'on goban: draw stone or if there is none m/u
+    If WholeBoardDisplayed OrElse (System.Math.Abs(Xgm - CurrentViewCenter.Xgm) < DetailSizeXYgm_2 + 1 AndAlso System.Math.Abs(Ygm - CurrentViewCenter.Ygm) < DetailSizeXYgm_2 + 1) Then 'on goban: draw stone or if there is none m/u
       ' This offset centres the hoshi square in the cell. For example, a cell of 15 px and a hoshi
       ' of 5 px give an offset of 5.
       xbr_2 = (Xpx_gm - HoshiSizeXYpx + 1) \ 2
       ybr_2 = (Ypx_gm - HoshiSizeXYpx + 1) \ 2
       x = Xgm2px(Xgm) - Xpx_gm_2
       y = Ygm2px(Ygm) - Ypx_gm_2
-      r_cell = New Rectangle(CInt(x), CInt(y), CInt(Xpx_gm), CInt(Ypx_gm))
+      r_cell = New Rectangle(x, y, Xpx_gm, Ypx_gm)
       r_hoshi = New Rectangle(x:=r_cell.X + xbr_2, y:=r_cell.Y + ybr_2, Width:=HoshiSizeXYpx, Height:=HoshiSizeXYpx)
       With GobanGraphics
         If v_clear Then
@@ -349,8 +342,8 @@ Partial Public Class Kaya
           'drag: if in whole board mode
           If WholeBoardDisplayed Then
             'in whole board mode, dragging mouse sets size of detail square
-            DetailSizeXYgm_2 = CSng(Math.Abs(CShort(v_bp.Xgm - MouseDownAt.Xgm)) _
-                                            + 1 + Math.Abs(CShort(v_bp.Ygm - MouseDownAt.Ygm)) + 1) * 0.25!
+            DetailSizeXYgm_2 = (Math.Abs(v_bp.Xgm - MouseDownAt.Xgm) _
+                                            + 1 + Math.Abs(v_bp.Ygm - MouseDownAt.Ygm) + 1) * 0.25!
             ' The half size is a quarter of width plus height of the dragged span. For example, a
             ' drag from (2,2) to (8,6) gives (7+5)*0.25 = 3. A span of 3 by 3 gives 1.5 and is
             ' ignored as too small.
@@ -367,8 +360,8 @@ Partial Public Class Kaya
             End If
           Else
             'in detail mode, dragging mouse moves detail view
-            v_bp.Xgm = CShort(CurrentViewCenter.Xgm + MouseDownAt.Xgm - v_bp.Xgm)
-            v_bp.Ygm = CShort(CurrentViewCenter.Ygm + MouseDownAt.Ygm - v_bp.Ygm)
+            v_bp.Xgm = CurrentViewCenter.Xgm + MouseDownAt.Xgm - v_bp.Xgm
+            v_bp.Ygm = CurrentViewCenter.Ygm + MouseDownAt.Ygm - v_bp.Ygm
             ' The view centre moves opposite to the drag, so the board follows the finger.
             ' Dragging two points right lowers the centre X by 2.
             ProposeViewCenter(v_bp, True, True)
@@ -695,7 +688,7 @@ Partial Public Class Kaya
             DrawAt(i, j, FieldType.Hoshi, False, False)
           End If
         Else
-          DrawAt(i, j, CType(Board(i, j), FieldType), False, False)
+          DrawAt(i, j, Board(i, j), False, False)
         End If
       Next i
     Next j

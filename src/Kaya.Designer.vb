@@ -747,7 +747,7 @@ Partial Public Class Kaya
     Sub DrawLabel(ByVal Xgm As Short, ByVal Ygm As Short, ByVal v_label As String)
         ' The palette follows what lies on the point, so the text contrasts with the stone or the
         ' board under it.
-        DrawLabel(Xgm, Ygm, v_label, ContrastPalette(CByte(Board(Xgm, Ygm))))
+        DrawLabel(Xgm, Ygm, v_label, ContrastPalette(Board(Xgm, Ygm)))
 
     End Sub
 

@@ -114,7 +114,7 @@ Partial Public Class Kaya
                 ' Invalidates only the one cell around the centre, so the picture box repaints
                 ' just that cell.
                 Dim RectToRedraw As New Rectangle(v_Xpx - [Global].Xpx_gm_2, v_Ypx - [Global].Ypx_gm_2, _
-                                                  CInt([Global].Xpx_gm), CInt([Global].Ypx_gm))
+                                                  [Global].Xpx_gm, [Global].Ypx_gm)
                 Goban.Invalidate(RectToRedraw)
             End If
         End With
@@ -306,7 +306,7 @@ Partial Public Class Kaya
         If NotOnBoard(CurrentMove.Pos) Then Exit Sub 'a pass has no stone
 
         ' The old field is cleared only once the new position is known to be free on the board.
-        Dim NewPos As BoardPosition = CurrentMove.Pos.Add(bvDirections(CInt(v_dir)))
+        Dim NewPos As BoardPosition = CurrentMove.Pos.Add(bvDirections(v_dir))
         If ExtendedBoard(NewPos) <> FieldType.Empty Then Exit Sub 'off the board is Border
         SetAt(CurrentMove.Pos, FieldType.Empty)
         CurrentMove.SetPos(NewPos)

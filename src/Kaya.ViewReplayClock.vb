@@ -20,7 +20,7 @@ Partial Public Class Kaya
      MaxYgm=[Global].BoardSizeXYgm_1
    else
      ' The inset is at least 6 px even when the borders are narrower.
-     kl=CInt(Max(6,Max(BorderWidth,BorderHeight)))
+     kl=Max(6,Max(BorderWidth,BorderHeight))
      MinXgm=CShort(Max([Global].CurrentViewCenter.Xgm-[Global].DetailSizeXYgm_2+0.001f,0))
      MinYgm=CShort(Max([Global].CurrentViewCenter.Ygm-[Global].DetailSizeXYgm_2+0.001f,0))
      MaxXgm=CShort(Min([Global].CurrentViewCenter.Xgm+[Global].DetailSizeXYgm_2-0.001f,CSng([Global].BoardSizeXYgm_1)))
@@ -83,18 +83,18 @@ Partial Public Class Kaya
      ' into 5..13, so the detail view never reaches past the board edge.
      If v_bp.Xgm <= v_rd_2 Then
        v_border = 2 'ShowBorderWest
-       v_bp.Xgm = CShort(v_rd_2)
+       v_bp.Xgm = v_rd_2
      ElseIf v_bp.Xgm >= ([Global].BoardSizeXYgm_1-v_rd_2) Then
        v_border=3 'ShowBorderEast
-       v_bp.Xgm = CShort([Global].BoardSizeXYgm_1 - v_rd_2)
+       v_bp.Xgm = [Global].BoardSizeXYgm_1 - v_rd_2
      End If
     
      If v_bp.Ygm <= v_rd_2 Then
        v_border = v_border Or CByte(8) 'ShowBorderNorth
-       v_bp.Ygm = CShort(v_rd_2) 'simplify calculation of CurrentOffsetYpx in ViewCenterChanged
+       v_bp.Ygm = v_rd_2 'simplify calculation of CurrentOffsetYpx in ViewCenterChanged
      ElseIf v_bp.Ygm >= ([Global].BoardSizeXYgm_1 - v_rd_2) Then
        v_border = v_border Or CByte(12) 'ShowBorderSouth
-       v_bp.Ygm = CShort([Global].BoardSizeXYgm_1 - v_rd_2)
+       v_bp.Ygm = [Global].BoardSizeXYgm_1 - v_rd_2
      End If
 
    'logic: if shift extends beyond view   
