@@ -620,19 +620,19 @@ end sub
 Public Sub ShowStatus(ByVal v_str As String, ByVal v_important As Boolean)
  ' Comment box and status label share one place. In full-width mode it is shown only if one of
  ' them was already visible.
- Dim v_moi As Boolean = (Not miFullWidth.Checked) OrElse tbComment.Visible OrElse lblStatus.Visible
+ Dim v_visible As Boolean = (Not miFullWidth.Checked) OrElse tbComment.Visible OrElse lblStatus.Visible
  tbComment.Hide()
  lblStatus.Text = v_str
- lblStatus.Visible = v_moi
+ lblStatus.Visible = v_visible
 End sub
 Public Sub ShowComment()
- Dim v_moi As Boolean = (Not miFullWidth.Checked) OrElse tbComment.Visible OrElse lblStatus.Visible
+ Dim v_visible As Boolean = (Not miFullWidth.Checked) OrElse tbComment.Visible OrElse lblStatus.Visible
  ' ReactToCommentChange is FALSE while Text is set here, so a handler that checks it can tell
  ' this change from an edit.
  ReactToCommentChange=FALSE
  lblStatus.Hide()
  tbComment.Text = [Global].CurrentMove.Comment
- tbComment.Visible = v_moi
+ tbComment.Visible = v_visible
  ReactToCommentChange=TRUE
 End sub
 Private Sub SetDisplayMode(v_dm as [Global].DisplayMode)
